@@ -1,0 +1,91 @@
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+
+''' <summary>
+''' Runs each scenario on a thread of its own, so that it gets new default instances of Form1 and
+''' Form2, on a temporary desktop with a clean INI, slot folders and registry keys. A timer closes
+''' the program's modal message boxes and answers CustomMessageBox, keeping their texts.
+''' </summary>
+Module Harness
+    Public Const RunKeyPath As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Run"
+    Public ReadOnly AppFolder As String = Path.GetDirectoryName(Application.ExecutablePath)
+    Public ReadOnly IniPath As String = Path.Combine(AppFolder, Path.GetFileNameWithoutExtension(Application.ExecutablePath) & ".ini")
+    Public ReadOnly DesktopFolder As String = Path.Combine(Path.GetTempPath(), "iconChangerTestDesktop")
+    ''' <summary>The texts of the message boxes and CustomMessageBoxes shown so far.</summary>
+    Public Messages As New List(Of String)
+    ''' <summary>The caption of the CustomMessageBox button to click.</summary>
+    Public Answer As String
+
+    Public Function SlotFolder(slot As Integer) As String
+        Return Path.Combine(AppFolder, "Desktop" & slot)
+    End Function
+
+    ''' <summary>Removes what earlier runs left and points the desktop at an empty folder.</summary>
+    Public Sub Clean()
+        File.Delete(IniPath)
+        For slot As Integer = 1 To 10
+            If Directory.Exists(SlotFolder(slot)) Then Directory.Delete(SlotFolder(slot), True)
+        Next
+        If Directory.Exists(DesktopFolder) Then Directory.Delete(DesktopFolder, True)
+        Directory.CreateDirectory(DesktopFolder)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", DesktopFolder)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\dktpChanger", False)
+        ' Windows always has the Run key; Mono's registry starts without it.
+        Registry.CurrentUser.CreateSubKey(RunKeyPath).DeleteValue(Application.ProductName, False)
+    End Sub
+
+    ''' <summary>Runs scenario on a new UI thread and rethrows what it throws.</summary>
+    Public Sub RunScenario(scenario As Action)
+        Dim failure As ExceptionDispatchInfo = Nothing
+        Dim uiThread As New Thread(
+            Sub()
+                Messages.Clear()
+                Answer = "いいえ"
+                Dim closer As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler closer.Tick, AddressOf CloseDialogs
+                closer.Start()
+                Try
+                    scenario()
+                Catch ex As Exception
+                    failure = ExceptionDispatchInfo.Capture(ex)
+                Finally
+                    closer.Dispose()
+                    _iconChanger.My.MyProject.Forms.Form2 = Nothing
+                    _iconChanger.My.MyProject.Forms.Form1 = Nothing
+                End Try
+            End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.Start()
+        uiThread.Join()
+        failure?.Throw()
+    End Sub
+
+    ''' <summary>Creates and shows the default instance of Form1, as the program's start does.</summary>
+    Public Function StartProgram() As _iconChanger.Form1
+        Dim main As _iconChanger.Form1 = _iconChanger.My.MyProject.Forms.Form1
+        main.Show()
+        Pump()
+        Return main
+    End Function
+
+    ''' <summary>Lets the form handle its pending messages, such as Shown.</summary>
+    Public Sub Pump()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
+    End Sub
+
+    Private Sub CloseDialogs(sender As Object, e As EventArgs)
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If TypeOf dialog Is _iconChanger.CustomMessageBox Then
+                Messages.Add(dialog.Controls(0).Text)
+                dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = Answer).PerformClick()
+            ElseIf dialog.GetType().Name = "MessageBoxForm" Then
+                Messages.Add(CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)))
+                dialog.Close()
+            End If
+        Next
+    End Sub
+End Module
