@@ -65,8 +65,9 @@ Public Class Form1
     '###########################################################
     Private Sub RefreshDesktop()
         ' Sent after desktop files are replaced so the shell window is notified. If no "Progman"
-        ' window exists, FindWindow returns IntPtr.Zero.
-        SendMessage(FindWindow("Progman", Nothing), WM_COMMAND, MIN_ALL, 0)
+        ' window exists, FindWindow returns IntPtr.Zero. The window is named by its title, as Mono
+        ' cannot pass Nothing for a Declare's String.
+        SendMessage(FindWindow("Progman", "Program Manager"), WM_COMMAND, MIN_ALL, 0)
     End Sub
 
     '###########################################################
@@ -533,10 +534,12 @@ Public Class Form1
         End If
 
         ' 共通デスクトップフォルダーのファイルをコピー
-        For Each filePath As String In Directory.GetFiles(allDesktopFolder)
-            Dim fileName As String = Path.GetFileName(filePath)
-            File.Copy(filePath, Path.Combine(desktopFolder, fileName), True)
-        Next
+        If Directory.Exists(allDesktopFolder) Then
+            For Each filePath As String In Directory.GetFiles(allDesktopFolder)
+                Dim fileName As String = Path.GetFileName(filePath)
+                File.Copy(filePath, Path.Combine(desktopFolder, fileName), True)
+            Next
+        End If
 
         ' ユーザーデスクトップフォルダーのファイルをコピー
         For Each filePath As String In Directory.GetFiles(currentDesktopFolder)

@@ -2,6 +2,9 @@ Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
 
+' The scenarios share the program's files, registry keys and Mono's one display connection.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs each scenario on a thread of its own, so that it gets new default instances of Form1 and
 ''' Form2, on a temporary desktop with a clean INI, slot folders and registry keys. A timer closes
@@ -19,6 +22,21 @@ Module Harness
 
     Public Function SlotFolder(slot As Integer) As String
         Return Path.Combine(AppFolder, "Desktop" & slot)
+    End Function
+
+    ''' <summary>Leaves exactly the named files on the desktop.</summary>
+    Public Sub PutOnDesktop(ParamArray names As String())
+        For Each existing As String In Directory.GetFiles(DesktopFolder)
+            File.Delete(existing)
+        Next
+        For Each name As String In names
+            File.WriteAllText(Path.Combine(DesktopFolder, name), name)
+        Next
+    End Sub
+
+    ''' <summary>The names of the files in folder, sorted.</summary>
+    Public Function FileNames(folder As String) As String()
+        Return Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n).ToArray()
     End Function
 
     ''' <summary>Removes what earlier runs left and points the desktop at an empty folder.</summary>
