@@ -976,7 +976,7 @@ Public Class Form1
             Else
                 desktopContextMenu.Items.Add($"{desktopName} (registered)")
             End If
-            AddHandler CType(desktopContextMenu.Items(desktopContextMenu.Items.Count - 1), ToolStripMenuItem).Click, AddressOf TaskbarMenu_Click
+            AddHandler CType(desktopContextMenu.Items(desktopContextMenu.Items.Count - 1), ToolStripMenuItem).Click, AddressOf TaskbarMenuItem_Click
         Next
 
         desktopContextMenu.Items.Add(New ToolStripSeparator())

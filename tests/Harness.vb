@@ -12,6 +12,8 @@ Imports System.Threading
 ''' </summary>
 Module Harness
     Public Const RunKeyPath As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Run"
+    ''' <summary>The program's Application.ProductName, which names its value under the Run key.</summary>
+    Public ReadOnly ProductName As String = GetType(_iconChanger.Form1).Assembly.GetCustomAttribute(Of AssemblyProductAttribute)().Product
     Public ReadOnly AppFolder As String = Path.GetDirectoryName(Application.ExecutablePath)
     Public ReadOnly IniPath As String = Path.Combine(AppFolder, Path.GetFileNameWithoutExtension(Application.ExecutablePath) & ".ini")
     Public ReadOnly DesktopFolder As String = Path.Combine(Path.GetTempPath(), "iconChangerTestDesktop")
@@ -50,7 +52,7 @@ Module Harness
         Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", DesktopFolder)
         Registry.CurrentUser.DeleteSubKeyTree("Software\dktpChanger", False)
         ' Windows always has the Run key; Mono's registry starts without it.
-        Registry.CurrentUser.CreateSubKey(RunKeyPath).DeleteValue(Application.ProductName, False)
+        Registry.CurrentUser.CreateSubKey(RunKeyPath).DeleteValue(ProductName, False)
     End Sub
 
     ''' <summary>Runs scenario on a new UI thread and rethrows what it throws.</summary>
@@ -85,6 +87,11 @@ Module Harness
         main.Show()
         Pump()
         Return main
+    End Function
+
+    ''' <summary>The tray icon's menu, as Form1 builds it.</summary>
+    Public Function TrayMenu(main As _iconChanger.Form1) As ContextMenuStrip
+        Return CType(GetType(_iconChanger.Form1).GetField("desktopContextMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), ContextMenuStrip)
     End Function
 
     ''' <summary>Lets the form handle its pending messages, such as Shown.</summary>
