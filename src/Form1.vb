@@ -562,7 +562,7 @@ Public Class Form1
         ComboBox1.SelectedIndex = selectedIndex
 
         '切替ボタンの有効化
-        ChangeButton.Enabled = True
+        ChangeButton.Enabled = (LockFlg = 0)
 
         '前回選択していたコンボボックスのインデックスを保持
         previousSelectedIndex = ComboBox1.SelectedIndex

@@ -21,6 +21,8 @@ Module Harness
     Public Messages As New List(Of String)
     ''' <summary>The caption of the CustomMessageBox button to click.</summary>
     Public Answer As String
+    ''' <summary>What to do with the next other dialog that opens, such as Form2.</summary>
+    Public WhileShown As Action(Of Form)
 
     Public Function SlotFolder(slot As Integer) As String
         Return Path.Combine(AppFolder, "Desktop" & slot)
@@ -62,6 +64,7 @@ Module Harness
             Sub()
                 Messages.Clear()
                 Answer = "いいえ"
+                WhileShown = Nothing
                 Dim closer As New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler closer.Tick, AddressOf CloseDialogs
                 closer.Start()
@@ -110,6 +113,10 @@ Module Harness
             ElseIf dialog.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)))
                 dialog.Close()
+            ElseIf WhileShown IsNot Nothing AndAlso dialog.Modal Then
+                ' Run outside this Tick, so that the timer closes the message boxes it opens.
+                dialog.BeginInvoke(WhileShown, dialog)
+                WhileShown = Nothing
             End If
         Next
     End Sub
