@@ -88,7 +88,11 @@ Module Harness
     Public Function StartProgram() As _iconChanger.Form1
         Dim main As _iconChanger.Form1 = _iconChanger.My.MyProject.Forms.Form1
         main.Show()
-        Pump()
+        ' Lets the form handle its pending messages, such as Shown.
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
         Return main
     End Function
 
@@ -96,14 +100,6 @@ Module Harness
     Public Function TrayMenu(main As _iconChanger.Form1) As ContextMenuStrip
         Return CType(GetType(_iconChanger.Form1).GetField("desktopContextMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), ContextMenuStrip)
     End Function
-
-    ''' <summary>Lets the form handle its pending messages, such as Shown.</summary>
-    Public Sub Pump()
-        For i As Integer = 1 To 20
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Next
-    End Sub
 
     Private Sub CloseDialogs(sender As Object, e As EventArgs)
         For Each dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
