@@ -83,7 +83,6 @@ Public Class TrayAndSettingsTests
                 main.JapaneseToolStripMenuItem.PerformClick()
                 Assert.Equal({"デスクトップチェンジャー", "登録", "切替", "削除", "Windows起動時に本アプリを常駐させる。", "登録", "戻る"},
                              {main.Text, main.RegisterButton.Text, main.ChangeButton.Text, main.DeleteButton.Text, main.CheckBox1.Text, licence.btnRegist.Text, licence.btnBack.Text})
-                menu = TrayMenu(main)
                 Assert.Equal({"設定画面", "終了"}, {menu.Items(11).Text, menu.Items(12).Text})
             End Sub)
     End Sub
