@@ -206,6 +206,7 @@ Public Class Form1
                 regkey.SetValue("StartDate", dtIni)
             End If
         End If
+        regkey.Close()
 
         If IniLangage = "Japanese" Then
             ' JapSet and EngSet rebuild the tray menu through CreateTaskbarMenu. That menu reads
@@ -264,6 +265,8 @@ Public Class Form1
         ' -1, which means no selection. Any value outside 0 to 10 makes this assignment throw
         ' ArgumentOutOfRangeException.
         ComboBox1.SelectedIndex = selectedIndex - 1
+        ' The saved slot is the one used before the next switch; with none saved it stays Desktop1.
+        previousSelectedIndex = Math.Max(ComboBox1.SelectedIndex, 0)
         notifyIcon.Icon = Me.Icon
         notifyIcon.Visible = True
         ' タスクトレイアイコンのマウスアップイベントを設定
@@ -317,6 +320,7 @@ Public Class Form1
             'チェックが外されたらキーを削除
             regkey.DeleteValue(Application.ProductName, False)
         End If
+        regkey.Close()
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
@@ -916,11 +920,11 @@ Public Class Form1
     Private Sub UpdateTaskbarMenuItems()
         ' タスクバーメニューのアイテムを更新
         Dim itemIndex As Integer = 1
-        ' Items are numbered in menu order, skipping separators. The state comes from the INI
-        ' file, not from desktopStates, so it reflects only what has already been written.
+        ' Items are numbered in menu order; the slots end at the separator. The state comes from
+        ' the INI file, not from desktopStates, so it reflects only what has already been written.
         For Each item As ToolStripItem In desktopContextMenu.Items
             If TypeOf item Is ToolStripSeparator Then
-                Continue For
+                Exit For
             End If
 
             Dim desktopItem As ToolStripMenuItem = DirectCast(item, ToolStripMenuItem)
@@ -1082,9 +1086,8 @@ Public Class Form1
     ' # Create        : 2024/8/9
     '###########################################################
     Private Sub EngSet()
-        ' IniLangage still holds the value from before this call here; it is reassigned below. The
-        ' returned MessageBoxOptions is not used by callers.
-        SetLanguageCulture(IniLangage)
+        ' The returned MessageBoxOptions is not used by callers.
+        SetLanguageCulture("English")
         EnglishToolStripMenuItem1.Checked = True
         JapaneseToolStripMenuItem.Checked = False
         IniLangage = "English"
@@ -1115,8 +1118,7 @@ please register it as shareware."
     ' # Create        : 2024/8/9
     '###########################################################
     Private Sub JapSet()
-        ' As in EngSet, the culture comes from IniLangage before it is reassigned.
-        SetLanguageCulture(IniLangage)
+        SetLanguageCulture("Japanese")
         EnglishToolStripMenuItem1.Checked = False
         JapaneseToolStripMenuItem.Checked = True
         IniLangage = "Japanese"

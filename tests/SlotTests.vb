@@ -52,8 +52,22 @@ Public Class SlotTests
                 main.ChangeButton.PerformClick()
                 Assert.Equal({"a.txt", "b.txt", "d.txt"}, FileNames(SlotFolder(1)))
                 Assert.Equal({"a.txt", "b.txt", "d.txt"}, FileNames(DesktopFolder))
+                main.ComboBox1.SelectedIndex = 1
+                main.RegisterButton.PerformClick()
+                main.終了ToolStripMenuItem.PerformClick()
             End Sub)
         Assert.Contains("デスクトップ切替完了！！", Messages)
+        ' After a restart, the slot used before is the saved one, not Desktop1.
+        RunScenario(
+            Sub()
+                Dim main As _iconChanger.Form1 = StartProgram()
+                Answer = "はい"
+                PutOnDesktop("e.txt")
+                main.ComboBox1.SelectedIndex = 0
+                main.ChangeButton.PerformClick()
+                Assert.Equal({"e.txt"}, FileNames(SlotFolder(2)))
+                Assert.Equal({"a.txt", "b.txt", "d.txt"}, FileNames(DesktopFolder))
+            End Sub)
     End Sub
 
     <Fact>

@@ -73,6 +73,7 @@ Public Class TrayAndSettingsTests
                              {main.Text, main.RegisterButton.Text, main.ChangeButton.Text, main.DeleteButton.Text, main.CheckBox1.Text, licence.btnRegist.Text, licence.btnBack.Text})
                 Dim menu As ContextMenuStrip = TrayMenu(main)
                 Assert.Equal({"SetupScreen", "Exit"}, {menu.Items(11).Text, menu.Items(12).Text})
+                Assert.True(menu.Items(11).Enabled AndAlso menu.Items(12).Enabled)
                 ' The rebuilt tray menu still switches to a registered slot.
                 Answer = "No"
                 PutOnDesktop("b.txt")
