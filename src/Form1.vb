@@ -124,8 +124,8 @@ Public Class Form1
         'WindowsレジストリにアクセスCreatesubKey(キー,True)
         Dim regkey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\dktpChanger")
         ' 画面の横幅と高さ
-        Dim SM_CXSCREEN As Integer = GetSystemMetrics(0)
-        Dim SM_CYSCREEN As Integer = GetSystemMetrics(1)
+        Dim screenWidth As Integer = GetSystemMetrics(SM_CXSCREEN)
+        Dim screenHeight As Integer = GetSystemMetrics(SM_CYSCREEN)
         ' iniファイルの座標を格納する変数を0で初期化
         Dim Xini As Integer = 0
         Dim Yini As Integer = 0
@@ -140,14 +140,14 @@ Public Class Form1
         ' The saved position is kept only when it lies left of the primary screen width. With a
         ' width of 1920, a saved 2000 becomes 0. Negative values pass through unchanged.
         Xini = Ini.GetProfileString("WindowPosition", "Left", Me.Left)
-        If SM_CXSCREEN > Xini Then
+        If screenWidth > Xini Then
             Me.Left = Xini
 
         Else
             Me.Left = 0
         End If
         Yini = Ini.GetProfileString("WindowPosition", "Top", Me.Top)
-        If SM_CYSCREEN > Yini Then
+        If screenHeight > Yini Then
             Me.Top = Yini
         Else
             Me.Top = 0
