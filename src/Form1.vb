@@ -359,11 +359,10 @@ Public Class Form1
     ' # Create        : 2024/8/9
     '###########################################################
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Dim valiaditet As String = If(CheckBox1.Checked, "1", "0")
         ' ポップアップメニューを更新
         UpdateTaskbarMenu()
         '初回処理以外にiniファイルを読み込めて、自動起動が指定されていれば起動時に最小化する
-        If File.Exists(strIniPath) And valiaditet = "1" And LockFlg = 0 Then
+        If File.Exists(strIniPath) And CheckBox1.Checked And LockFlg = 0 Then
             HideForm()
         End If
     End Sub
@@ -516,10 +515,10 @@ Public Class Form1
         Dim desktopFolder As String = Path.Combine(strPath, desktopName)
 
         ' 共通デスクトップフォルダーパス
-        Dim allDesktopFolder As String = Path.Combine(New String() {Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory)})
+        Dim allDesktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory)
 
         ' ユーザーデスクトップフォルダーパス
-        Dim currentDesktopFolder As String = Path.Combine(New String() {Environment.GetFolderPath(Environment.SpecialFolder.Desktop)})
+        Dim currentDesktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
         ' Desktop フォルダーが存在しない場合は作成
         If Directory.Exists(desktopFolder) Then
@@ -792,8 +791,6 @@ Public Class Form1
             DeleteButton.Enabled = False
             ChangeButton.Enabled = False
         End If
-
-        Dim selectedIndex As Integer = ComboBox1.SelectedIndex
     End Sub
     '###########################################################
     ' # Name          : SetLanguageCulture(language As String)
@@ -873,7 +870,7 @@ Public Class Form1
 
         Dim desktopName As String = $"Desktop{index}"
         Dim desktopFolder As String = Path.Combine(basePath, desktopName)
-        Dim currentDesktopFolder As String = Path.Combine(New String() {Environment.GetFolderPath(Environment.SpecialFolder.Desktop)})
+        Dim currentDesktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
         ' 現在のデスクトップフォルダのファイルを全て削除
         For Each filePath As String In Directory.GetFiles(currentDesktopFolder)
@@ -903,7 +900,7 @@ Public Class Form1
         Dim desktopFolder As String = Path.Combine(strPath, desktopName)
 
         ' デスクトップジェネラルフォルダーのパス    
-        Dim currentDesktopFolder As String = Path.Combine(New String() {Environment.GetFolderPath(Environment.SpecialFolder.Desktop)})
+        Dim currentDesktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
         ' Desktop フォルダーの既存のファイルを削除
         For Each filePath As String In Directory.GetFiles(desktopFolder)
@@ -980,7 +977,7 @@ Public Class Form1
             Else
                 desktopContextMenu.Items.Add($"{desktopName} (registered)")
             End If
-            AddHandler CType(desktopContextMenu.Items(desktopContextMenu.Items.Count - 1), ToolStripMenuItem).Click, AddressOf TaskbarMenuItem_Click
+            AddHandler desktopContextMenu.Items(desktopContextMenu.Items.Count - 1).Click, AddressOf TaskbarMenuItem_Click
         Next
 
         desktopContextMenu.Items.Add(New ToolStripSeparator())

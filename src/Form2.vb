@@ -17,9 +17,7 @@ Public Class Form2
     Public fm2Msg3 As String
 
     Private Sub btnBack_Click(sender As Object, e As EventArgs) Handles btnBack.Click
-        With Me
-            .Dispose()
-        End With
+        Me.Dispose()
     End Sub
 
     Private Sub btnRegist_Click(sender As Object, e As EventArgs) Handles btnRegist.Click
