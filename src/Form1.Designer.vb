@@ -31,8 +31,8 @@ Partial Class Form1
         ファイルToolStripMenuItem = New ToolStripMenuItem()
         終了ToolStripMenuItem = New ToolStripMenuItem()
         OptionToolStripMenuItem = New ToolStripMenuItem()
+        LanguageToolStripMenuItem = New ToolStripMenuItem()
         EnglishToolStripMenuItem = New ToolStripMenuItem()
-        EnglishToolStripMenuItem1 = New ToolStripMenuItem()
         JapaneseToolStripMenuItem = New ToolStripMenuItem()
         LicenseToolStripMenuItem = New ToolStripMenuItem()
         CheckBox1 = New CheckBox()
@@ -105,23 +105,23 @@ Partial Class Form1
         ' 
         ' OptionToolStripMenuItem
         ' 
-        OptionToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {EnglishToolStripMenuItem, LicenseToolStripMenuItem})
+        OptionToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {LanguageToolStripMenuItem, LicenseToolStripMenuItem})
         OptionToolStripMenuItem.Name = "OptionToolStripMenuItem"
         OptionToolStripMenuItem.Size = New Size(54, 20)
         OptionToolStripMenuItem.Text = "option"
         ' 
+        ' LanguageToolStripMenuItem
+        ' 
+        LanguageToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {EnglishToolStripMenuItem, JapaneseToolStripMenuItem})
+        LanguageToolStripMenuItem.Name = "LanguageToolStripMenuItem"
+        LanguageToolStripMenuItem.Size = New Size(126, 22)
+        LanguageToolStripMenuItem.Text = "Language"
+        ' 
         ' EnglishToolStripMenuItem
         ' 
-        EnglishToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {EnglishToolStripMenuItem1, JapaneseToolStripMenuItem})
         EnglishToolStripMenuItem.Name = "EnglishToolStripMenuItem"
-        EnglishToolStripMenuItem.Size = New Size(126, 22)
-        EnglishToolStripMenuItem.Text = "Language"
-        ' 
-        ' EnglishToolStripMenuItem1
-        ' 
-        EnglishToolStripMenuItem1.Name = "EnglishToolStripMenuItem1"
-        EnglishToolStripMenuItem1.Size = New Size(121, 22)
-        EnglishToolStripMenuItem1.Text = "English"
+        EnglishToolStripMenuItem.Size = New Size(121, 22)
+        EnglishToolStripMenuItem.Text = "English"
         ' 
         ' JapaneseToolStripMenuItem
         ' 
@@ -181,8 +181,8 @@ Partial Class Form1
     Friend WithEvents 終了ToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents CheckBox1 As CheckBox
     Friend WithEvents OptionToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LanguageToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents EnglishToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents EnglishToolStripMenuItem1 As ToolStripMenuItem
     Friend WithEvents JapaneseToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents LicenseToolStripMenuItem As ToolStripMenuItem
 End Class

@@ -27,7 +27,7 @@ Public Class Form1
     ''' This is a 0-based combo index naming the slot offered for refresh before the next switch.
     ''' </summary>
     Private previousSelectedIndex As Integer = 0
-    Dim IniLangage As String
+    Dim IniLanguage As String
     Dim SetupScreenMsg As String
     Dim ExitMsg As String
     Dim RegistrationMsg As String
@@ -88,7 +88,7 @@ Public Class Form1
 
         Ini.WriteProfileString("Settings", "AutoStart", startup)
         ' 使用言語の保存
-        Ini.WriteProfileString("Settings", "Language", IniLangage)
+        Ini.WriteProfileString("Settings", "Language", IniLanguage)
 
         ' レジストKeyの保存
         Ini.WriteProfileString("Settings", "RegKey", Form2.txtRegistKey.Text)
@@ -100,7 +100,7 @@ Public Class Form1
             Ini.WriteProfileString("DesktopStates", desktopName, state)
         Next
 
-        ' MyBase.OnFormClosing raises the FormClosing event, so frmMain_FormClosing runs inside
+        ' MyBase.OnFormClosing raises the FormClosing event, so Form1_FormClosing runs inside
         ' this call and writes the same INI keys a second time. SelectedDesktop is written here
         ' only when no handler cancelled the close.
         MyBase.OnFormClosing(e)
@@ -154,7 +154,7 @@ Public Class Form1
         End If
         'iniファイルのデータを読み込んでCheckBox1にセットする
         Dim autoStart As String = Ini.GetProfileString("Settings", "AutoStart", "0")
-        IniLangage = Ini.GetProfileString("Settings", "Language", "Japanese")
+        IniLanguage = Ini.GetProfileString("Settings", "Language", "Japanese")
         gRegistKey = Ini.GetProfileString("Settings", "RegKey", "")
         If gRegistKey = "" Then
             ' This falls back to the copy in HKCU\Software\dktpChanger when the INI has no key.
@@ -208,7 +208,7 @@ Public Class Form1
         End If
         regkey.Close()
 
-        If IniLangage = "Japanese" Then
+        If IniLanguage = "Japanese" Then
             ' JapSet and EngSet rebuild the tray menu through CreateTaskbarMenu. That menu reads
             ' slot states from the INI, not from desktopStates, so it can run before desktopStates
             ' is filled.
@@ -618,8 +618,8 @@ Public Class Form1
         ' The first ten tray items are the slots in order, as built by UpdateTaskbarMenu. The menu
         ' position therefore equals the combo index. Setting it raises SelectedIndexChanged before
         ' the switch runs.
-        Dim itemTag As Integer = desktopContextMenu.Items.IndexOf(clickedItem)
-        ComboBox1.SelectedIndex = itemTag
+        Dim itemIndex As Integer = desktopContextMenu.Items.IndexOf(clickedItem)
+        ComboBox1.SelectedIndex = itemIndex
         ChangeButton_Click(sender, e)
         UpdateTaskbarMenu()
 
@@ -834,7 +834,7 @@ Public Class Form1
                 Dim yesText As String
                 Dim noText As String
 
-                If IniLangage = "Japanese" Then
+                If IniLanguage = "Japanese" Then
                     msgText = $"切り替える前に{desktopName}の内容を最新化しますか？"
                     capText = "確認"
                     yesText = "はい"
@@ -1045,7 +1045,7 @@ Public Class Form1
         SetAutoStart()
     End Sub
 
-    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' チェックボックスの状態に応じて AutoStart の値を設定
         Dim startup As String = If(CheckBox1.Checked, "1", "0")
         ' フォームの位置を取得
@@ -1056,7 +1056,7 @@ Public Class Form1
         ' 選択されているコンボボックスのインデックスを保存
         Ini.WriteProfileString("Settings", "SelectedDesktop", (ComboBox1.SelectedIndex + 1).ToString())
         ' 使用言語の保存
-        Ini.WriteProfileString("Settings", "Language", IniLangage)
+        Ini.WriteProfileString("Settings", "Language", IniLanguage)
 
         ' レジストKeyの保存
         Ini.WriteProfileString("Settings", "RegKey", Form2.txtRegistKey.Text)
@@ -1070,7 +1070,7 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub EnglishToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles EnglishToolStripMenuItem1.Click
+    Private Sub EnglishToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EnglishToolStripMenuItem.Click
         EngSet()         ' 英語設定
     End Sub
 
@@ -1085,9 +1085,9 @@ Public Class Form1
     Private Sub EngSet()
         ' The returned MessageBoxOptions is not used by callers.
         SetLanguageCulture("English")
-        EnglishToolStripMenuItem1.Checked = True
+        EnglishToolStripMenuItem.Checked = True
         JapaneseToolStripMenuItem.Checked = False
-        IniLangage = "English"
+        IniLanguage = "English"
         Me.Text = "DesktopChanger"
         RegisterButton.Text = "Register"
         ChangeButton.Text = "Change"
@@ -1116,9 +1116,9 @@ please register it as shareware."
     '###########################################################
     Private Sub JapSet()
         SetLanguageCulture("Japanese")
-        EnglishToolStripMenuItem1.Checked = False
+        EnglishToolStripMenuItem.Checked = False
         JapaneseToolStripMenuItem.Checked = True
-        IniLangage = "Japanese"
+        IniLanguage = "Japanese"
         Me.Text = "デスクトップチェンジャー"
         RegisterButton.Text = "登録"
         ChangeButton.Text = "切替"

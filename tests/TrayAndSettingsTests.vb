@@ -37,7 +37,7 @@ Public Class TrayAndSettingsTests
                 PutOnDesktop("a.txt")
                 main.ComboBox1.SelectedIndex = 2
                 main.RegisterButton.PerformClick()
-                main.EnglishToolStripMenuItem1.PerformClick()
+                main.EnglishToolStripMenuItem.PerformClick()
                 main.終了ToolStripMenuItem.PerformClick()
                 Assert.False(main.Visible)
                 Assert.False(main.IsDisposed)
@@ -68,7 +68,7 @@ Public Class TrayAndSettingsTests
                 Dim licence As _iconChanger.Form2 = _iconChanger.My.MyProject.Forms.Form2
                 PutOnDesktop("a.txt")
                 main.RegisterButton.PerformClick()
-                main.EnglishToolStripMenuItem1.PerformClick()
+                main.EnglishToolStripMenuItem.PerformClick()
                 Assert.Equal({"DesktopChanger", "Register", "Change", "Delete", "This application is resident when Windows starts up.", "Regist", "Back"},
                              {main.Text, main.RegisterButton.Text, main.ChangeButton.Text, main.DeleteButton.Text, main.CheckBox1.Text, licence.btnRegist.Text, licence.btnBack.Text})
                 Dim menu As ContextMenuStrip = TrayMenu(main)
