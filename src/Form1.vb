@@ -249,7 +249,6 @@ Public Class Form1
             ' missing key, so CheckIfRegistered, and everything that calls it, must not run before
             ' this loop.
             desktopStates(deskTopName) = Ini.GetProfileString("DesktopStates", deskTopName, "empty")
-            Dim deskTopPath As String = Path.Combine(strPath, deskTopName)
             ' コンボボックスにデスクトップを追加
             ComboBox1.Items.Add($"{deskTopName} ({desktopStates(deskTopName)})") '↑ アイテム再生成・追加
             ' タスクトレイの状態見出しに状態を追加
